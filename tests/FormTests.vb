@@ -64,24 +64,26 @@ Public Class FormTests
     Private Shared Sub WithDialog(title As String, click As Action, inside As Action(Of Form))
         Dim found As Form = Nothing
         Dim failure As Exception = Nothing
-        Dim deadline As DateTime
+        Dim deadline As DateTime = DateTime.Now.AddSeconds(10)
         Dim timer As New Timer With {.Interval = 50}
         AddHandler timer.Tick,
             Sub()
-                If found Is Nothing Then
-                    found = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) f.Text = title AndAlso f.Visible)
-                    If found Is Nothing Then Exit Sub
+                Dim shown As Form = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) f.Text = title AndAlso f.Visible)
+                If found Is Nothing AndAlso shown IsNot Nothing Then
+                    found = shown
                     deadline = DateTime.Now.AddSeconds(5)
                     Try
                         inside(found)
                     Catch ex As Exception
-                        failure = ex
+                        failure = If(failure, ex)
                         found.Close()
                     End Try
                 ElseIf DateTime.Now > deadline Then
-                    timer.Stop()
-                    found.Close()
-                    If failure Is Nothing Then failure = New AssertionException(title & " was left open")
+                    ' The window on top was left open, or stands in the way: close it and fail.
+                    Dim top As Form = Application.OpenForms(Application.OpenForms.Count - 1)
+                    failure = If(failure, New AssertionException(top.Text & " was left open"))
+                    top.Close()
+                    deadline = DateTime.Now.AddSeconds(5)
                 End If
             End Sub
         timer.Start()
