@@ -58,27 +58,27 @@ Public Class Form1
         bytMinimumX(1) = fileContents(5)
         ' Two bytes are combined high byte first and read back as hex. For example, low 3F and
         ' high 01 give "13F", which is shown as 319.
-        strMinimumX = Hex(bytMinimumX(1)) & Hex(bytMinimumX(0))
+        strMinimumX = Hex(bytMinimumX(1)) & Strings.Right("0" & Hex(bytMinimumX(0)), 2)
 
         bytMinimumY(0) = fileContents(6)
         bytMinimumY(1) = fileContents(7)
-        strMinimumY = Hex(bytMinimumY(1)) & Hex(bytMinimumY(0))
+        strMinimumY = Hex(bytMinimumY(1)) & Strings.Right("0" & Hex(bytMinimumY(0)), 2)
 
         bytMaximumX(0) = fileContents(8)
         bytMaximumX(1) = fileContents(9)
-        strMaximumX = Hex(bytMaximumX(1)) & Hex(bytMaximumX(0))
+        strMaximumX = Hex(bytMaximumX(1)) & Strings.Right("0" & Hex(bytMaximumX(0)), 2)
 
         bytMaximumY(0) = fileContents(10)
         bytMaximumY(1) = fileContents(11)
-        strMaximumY = Hex(bytMaximumY(1)) & Hex(bytMaximumY(0))
+        strMaximumY = Hex(bytMaximumY(1)) & Strings.Right("0" & Hex(bytMaximumY(0)), 2)
 
         bytHorizontalResolution(0) = fileContents(12)
         bytHorizontalResolution(1) = fileContents(13)
-        strHorizontalResolution = Hex(bytHorizontalResolution(1)) & Hex(bytHorizontalResolution(0))
+        strHorizontalResolution = Hex(bytHorizontalResolution(1)) & Strings.Right("0" & Hex(bytHorizontalResolution(0)), 2)
 
         bytVerticalResolution(0) = fileContents(14)
         bytVerticalResolution(1) = fileContents(15)
-        strVerticalResolution = Hex(bytVerticalResolution(1)) & Hex(bytVerticalResolution(0))
+        strVerticalResolution = Hex(bytVerticalResolution(1)) & Strings.Right("0" & Hex(bytVerticalResolution(0)), 2)
 
         TextBox1.Text = "Header Field: " & bytHeaderField.ToString & vbCrLf
         TextBox1.Text = TextBox1.Text & "Version Number: " & bytVersionNumber.ToString & vbCrLf
@@ -116,22 +116,22 @@ Public Class Form1
 
         bytNumberBytesColorPlane(0) = fileContents(66)
         bytNumberBytesColorPlane(1) = fileContents(67)
-        strNumberBytesColorPlane = Hex(bytNumberBytesColorPlane(1)) & Hex(bytNumberBytesColorPlane(0))
+        strNumberBytesColorPlane = Hex(bytNumberBytesColorPlane(1)) & Strings.Right("0" & Hex(bytNumberBytesColorPlane(0)), 2)
         TextBox1.Text = TextBox1.Text & "Number Bytes Color Plane: " & strNumberBytesColorPlane & vbTab & Val("&H" & strNumberBytesColorPlane) & vbCrLf
 
         bytModeConstruePalette(0) = fileContents(68)
         bytModeConstruePalette(1) = fileContents(69)
-        strModeConstruePalette = Hex(bytModeConstruePalette(1)) & Hex(bytModeConstruePalette(0))
+        strModeConstruePalette = Hex(bytModeConstruePalette(1)) & Strings.Right("0" & Hex(bytModeConstruePalette(0)), 2)
         TextBox1.Text = TextBox1.Text & "Mode Construe Palette: " & strModeConstruePalette & vbTab & Val("&H" & strModeConstruePalette) & vbCrLf
 
         bytHorizontalResolutionSourceScreen(0) = fileContents(70)
         bytHorizontalResolutionSourceScreen(1) = fileContents(71)
-        strHorizontalResolutionSourceScreen = Hex(bytHorizontalResolutionSourceScreen(1)) & Hex(bytHorizontalResolutionSourceScreen(0))
+        strHorizontalResolutionSourceScreen = Hex(bytHorizontalResolutionSourceScreen(1)) & Strings.Right("0" & Hex(bytHorizontalResolutionSourceScreen(0)), 2)
         TextBox1.Text = TextBox1.Text & "Horizontal Resolution Source Screen: " & strHorizontalResolutionSourceScreen & vbTab & Val("&H" & strHorizontalResolutionSourceScreen) & vbCrLf
 
         bytVericalResolutionSourceScreen(0) = fileContents(72)
         bytVericalResolutionSourceScreen(1) = fileContents(73)
-        strVerticalResolutionSourceScreen = Hex(bytVericalResolutionSourceScreen(1)) & Hex(bytVericalResolutionSourceScreen(0))
+        strVerticalResolutionSourceScreen = Hex(bytVericalResolutionSourceScreen(1)) & Strings.Right("0" & Hex(bytVericalResolutionSourceScreen(0)), 2)
         TextBox1.Text = TextBox1.Text & "Vertical Resolution Source Screen: " & strVerticalResolutionSourceScreen _
             & vbTab & Val("&H" & strVerticalResolutionSourceScreen) & vbCrLf
 

@@ -228,6 +228,17 @@ Public Class FormTests
                    End Sub)
     End Sub
 
+    <Test> Public Sub ShowImageKeepsLowByteDigitsOfWideImage()
+        Process(WritePcx(5, 1, 260, 1, {&HFF, 1, &HFF, 1, &HFF, 1, &HFF, 1, &HC7, 1, 2}, RedBluePalette()))
+        StringAssert.Contains("MaximumX: 103" & vbTab & "259", form.TextBox1.Text)
+        WithDialog("Show Image", AddressOf form.btnShowImage.PerformClick,
+                   Sub(shown)
+                       AssertPixels(CType(shown, PCX_Format.frmShowImage).PictureBox1.Image,
+                                    Enumerable.Repeat(Color.Red, 259).Concat({Color.Blue}).ToArray())
+                       shown.Close()
+                   End Sub)
+    End Sub
+
     <Test> Public Sub ShowImageDrawsVersion5TwentyFourBitImage()
         Process(WritePcx(5, 3, 2, 1, {&HC2, &HC8, &H10, &H20, &H30, &H40}))
         WithDialog("Show Image", AddressOf form.btnShowImage.PerformClick,
