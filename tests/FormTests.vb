@@ -58,8 +58,8 @@ Public Class FormTests
 
     ''' <summary>
     ''' Clicks with click, and once a window titled title is shown runs inside on it, which must
-    ''' close it. A failure inside is raised here after the window is closed, so no modal window
-    ''' is left open.
+    ''' close it. A window left open 5 seconds after that, or one standing in the way 10 seconds
+    ''' after the click, is closed, so no modal window hangs the run; failures are raised here.
     ''' </summary>
     Private Shared Sub WithDialog(title As String, click As Action, inside As Action(Of Form))
         Dim found As Form = Nothing
@@ -133,8 +133,7 @@ Public Class FormTests
         form.TextBox1.Text = "old output"
         WithDialog("Open", AddressOf form.OpenToolStripMenuItem.PerformClick,
                    Sub(dialog)
-                       Dim boxes = dialog.Controls.OfType(Of ComboBox)()
-                       boxes.First(Function(b) b.Text = "").Text = path
+                       dialog.Controls.OfType(Of ComboBox)().First(Function(b) b.Text = "").Text = path
                        dialog.Controls.OfType(Of Button)().First(Function(b) b.Text = "Open").PerformClick()
                    End Sub)
         Assert.AreEqual(path, form.txtFilename.Text)
