@@ -139,7 +139,7 @@ Public Class frmShowImage
         Dim intWidthOfImage As Integer
         Dim intHeightOfImage As Integer
         Dim intIntensity, intEncodedByte As Byte
-        Dim RedPlane(2000), GreenPlane(2000), BluePlane(2000) As Byte
+        Dim RedPlane(), GreenPlane(), BluePlane() As Byte
         Dim i, j, k As Integer
         Dim flgEncodedByte, flgEncodedByteFound As Boolean
         Dim x As Integer
@@ -160,6 +160,8 @@ Public Class frmShowImage
             PictureBox1.Height = 800
 
             Dim intByteCounter As Integer = Val("&H" & strNumberBytesColorPlane)
+            'size the planes to hold a whole scan line and the image width
+            ReDim RedPlane(Math.Max(intByteCounter, intWidthOfImage)), GreenPlane(Math.Max(intByteCounter, intWidthOfImage)), BluePlane(Math.Max(intByteCounter, intWidthOfImage))
 
             'initialize X,Y for beginning of drawing
             x = 0

@@ -246,6 +246,22 @@ Public Class FormTests
                                     Color.FromArgb(200, 16, 48), Color.FromArgb(200, 32, 64))
                        shown.Close()
                    End Sub)
+
+        ' Each plane of this line holds 2100 bytes: 33 runs of 63, then one of 21.
+        Dim wide As New List(Of Byte)
+        For Each value As Byte In {200, 16, 48}
+            For run As Integer = 1 To 33
+                wide.AddRange({&HFF, value})
+            Next
+            wide.AddRange({&HD5, value})
+        Next
+        Process(WritePcx(5, 3, 2100, 1, wide.ToArray()))
+        WithDialog("Show Image", AddressOf form.btnShowImage.PerformClick,
+                   Sub(shown)
+                       AssertPixels(CType(shown, PCX_Format.frmShowImage).PictureBox1.Image,
+                                    Enumerable.Repeat(Color.FromArgb(200, 16, 48), 2100).ToArray())
+                       shown.Close()
+                   End Sub)
     End Sub
 
     <Test> Public Sub SaveAsPngWritesShownImage()
