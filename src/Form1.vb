@@ -12,6 +12,12 @@ Public Class Form1
         ' This runs first on the UI thread so fileContents, the palette marker and
         ' intEndOfImageData are set before the worker reads them.
         Call ProcessPCXFile()
+        ' A file that ProcessPCXFile refuses leaves the text box empty, and nothing more is read.
+        If TextBox1.Text = "" Then
+            Button1.Enabled = True
+            btnCancel.Enabled = False
+            Exit Sub
+        End If
 
         If chkDontShowImageData.Checked = False Then
             blnWorking = True
@@ -37,7 +43,13 @@ Public Class Form1
             ColorPalette(i) = 0
         Next
 
-        fileContents = My.Computer.FileSystem.ReadAllBytes(txtFilename.Text)
+        TextBox1.Text = ""
+        Try
+            fileContents = My.Computer.FileSystem.ReadAllBytes(txtFilename.Text)
+        Catch exError As Exception
+            MsgBox(exError.Message, MsgBoxStyle.Critical, "Process PCX File")
+            Exit Sub
+        End Try
 
         ' The header reads fixed offsets up to 127, so shorter files stop here.
         If fileContents.Length < 130 Then

@@ -153,7 +153,15 @@ Public Class FormTests
         StringAssert.DoesNotContain("Image Data", text)
     End Sub
 
-    <Test> Public Sub ProcessRefusesShortFileAndWarnsOfWrongHeaderField()
+    <Test> Public Sub ProcessRefusesMissingOrShortFileAndWarnsOfWrongHeaderField()
+        Dim missing As String = IO.Path.Combine(IO.Path.GetTempPath(), IO.Path.GetRandomFileName())
+        WithDialog("Process PCX File", Sub() Process(missing),
+                   Sub(box)
+                       StringAssert.Contains(missing, MessageText(box))
+                       box.Close()
+                   End Sub)
+        Assert.True(form.Button1.Enabled)
+
         Dim shortFile As String = IO.Path.GetTempFileName()
         File.WriteAllBytes(shortFile, New Byte(128) {})
         WithDialog("Process PCX File", Sub() Process(shortFile),
