@@ -306,9 +306,10 @@ Public Class Form1
 
     Private Sub BackgroundWorker1_RunWorkerCompleted(sender As Object, e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles BackgroundWorker1.RunWorkerCompleted
         blnWorking = False
+        If e.Error IsNot Nothing Then MsgBox(e.Error.Message, MsgBoxStyle.Critical, "Process PCX File")
         ' The worker only builds strTemp. The text box is updated here because RunWorkerCompleted
-        ' runs on the UI thread.
-        TextBox1.Text = TextBox1.Text & strTemp & vbCrLf & vbCrLf
+        ' runs on the UI thread. After Cancel, which has added the text already, it is not.
+        If Not e.Cancelled Then TextBox1.Text = TextBox1.Text & strTemp & vbCrLf & vbCrLf
         Button1.Enabled = True
         btnShowImage.Enabled = True
         btnCancel.Enabled = False

@@ -204,10 +204,14 @@ Public Class FormTests
         Next
         form.chkDontShowImageData.Checked = False
         form.txtFilename.Text = WritePcx(5, 1, 200, 100, data, RedBluePalette())
+        PCX_Format.strTemp = Nothing
         form.Button1.PerformClick()
+        Dim until As DateTime = DateTime.Now.AddSeconds(30)
+        While (PCX_Format.strTemp Is Nothing OrElse Not PCX_Format.strTemp.Contains("5" & vbTab & "5")) AndAlso DateTime.Now < until
+            Application.DoEvents()
+        End While
         form.btnCancel.PerformClick()
         StringAssert.StartsWith("Length of text: ", form.lblLengthOfText.Text)
-        Dim until As DateTime = DateTime.Now.AddSeconds(30)
         While Not form.Button1.Enabled AndAlso DateTime.Now < until
             Application.DoEvents()
         End While
@@ -215,6 +219,7 @@ Public Class FormTests
         Dim listed As Integer = (form.TextBox1.Text.Length - form.TextBox1.Text.Replace("5" & vbTab & "5" & vbTab, "").Length) \ 4
         Assert.Greater(listed, 0)
         Assert.Less(listed, data.Length)
+        Assert.AreEqual(1, form.TextBox1.Text.Split({"Image Data"}, StringSplitOptions.None).Length - 1, "the listing was added twice")
     End Sub
 
     <Test> Public Sub ShowImageDrawsPaletteImageWithSettings()
