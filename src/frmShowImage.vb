@@ -290,6 +290,7 @@ Public Class frmShowImage
             If UCase(Mid(SaveFileDialog1.FileName, intLen - 2)) = "JPG" Then PictureBox1.Image.Save(SaveFileDialog1.FileName, System.Drawing.Imaging.ImageFormat.Jpeg)
             If UCase(Mid(SaveFileDialog1.FileName, intLen - 2)) = "PNG" Then PictureBox1.Image.Save(SaveFileDialog1.FileName, System.Drawing.Imaging.ImageFormat.Png)
             If UCase(Mid(SaveFileDialog1.FileName, intLen - 2)) = "GIF" Then PictureBox1.Image.Save(SaveFileDialog1.FileName, System.Drawing.Imaging.ImageFormat.Gif)
+            If Array.IndexOf({"BMP", "JPG", "PNG", "GIF"}, UCase(Mid(SaveFileDialog1.FileName, intLen - 2))) < 0 Then MsgBox("Nothing was saved: the name must end in .bmp, .jpg, .png or .gif.", MsgBoxStyle.Exclamation, "Save As")
 
         Catch exError As Exception
             MsgBox(exError.Message, MsgBoxStyle.Exclamation, "Save As")
