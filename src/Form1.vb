@@ -141,9 +141,9 @@ Public Class Form1
         strHorizontalResolutionSourceScreen = Hex(bytHorizontalResolutionSourceScreen(1)) & Strings.Right("0" & Hex(bytHorizontalResolutionSourceScreen(0)), 2)
         TextBox1.Text = TextBox1.Text & "Horizontal Resolution Source Screen: " & strHorizontalResolutionSourceScreen & vbTab & Val("&H" & strHorizontalResolutionSourceScreen) & vbCrLf
 
-        bytVericalResolutionSourceScreen(0) = fileContents(72)
-        bytVericalResolutionSourceScreen(1) = fileContents(73)
-        strVerticalResolutionSourceScreen = Hex(bytVericalResolutionSourceScreen(1)) & Strings.Right("0" & Hex(bytVericalResolutionSourceScreen(0)), 2)
+        bytVerticalResolutionSourceScreen(0) = fileContents(72)
+        bytVerticalResolutionSourceScreen(1) = fileContents(73)
+        strVerticalResolutionSourceScreen = Hex(bytVerticalResolutionSourceScreen(1)) & Strings.Right("0" & Hex(bytVerticalResolutionSourceScreen(0)), 2)
         TextBox1.Text = TextBox1.Text & "Vertical Resolution Source Screen: " & strVerticalResolutionSourceScreen _
             & vbTab & Val("&H" & strVerticalResolutionSourceScreen) & vbCrLf
 

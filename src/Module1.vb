@@ -17,7 +17,7 @@ Module Module1
     Public bytNumberBytesColorPlane(2) As Byte
     Public bytModeConstruePalette(2) As Byte
     Public bytHorizontalResolutionSourceScreen(2) As Byte
-    Public bytVericalResolutionSourceScreen(2) As Byte
+    Public bytVerticalResolutionSourceScreen(2) As Byte
 
     Public ColorPalette(769) As Byte
     Public strMinimumX As String
