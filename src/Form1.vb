@@ -294,7 +294,7 @@ Public Class Form1
 
         ' Do some time-consuming work on this thread.
         Dim worker As System.ComponentModel.BackgroundWorker = CType(sender, System.ComponentModel.BackgroundWorker)
-        Dim max As Integer = CInt(Fix(e.Argument))
+        Dim max As Integer = CInt(e.Argument)
         e.Result = TimeConsumingOperation(worker, max)
         ' Marking the result as cancelled lets RunWorkerCompleted see that the run was stopped.
         If worker.CancellationPending = True Then
@@ -318,9 +318,6 @@ Public Class Form1
 
     Private Function TimeConsumingOperation(bw As System.ComponentModel.BackgroundWorker, sleepPeriod As Integer) As Integer
         Dim i As Integer
-
-        Dim intResult As Integer
-        intResult = 0
 
         strTemp = vbCrLf & "Image Data" & vbCrLf
         ' Image data starts right after the 128-byte header. It runs to intEndOfImageData, which
@@ -377,7 +374,7 @@ Public Class Form1
             strTemp = strTemp & vbCrLf & vbCrLf
         End If
 
-        Return intResult
+        Return 0
     End Function
 
     Private Sub ProcessImageDataWithoutShowing()
