@@ -286,11 +286,13 @@ Public Class frmShowImage
         Dim intLen As Integer = Len(SaveFileDialog1.FileName)
         Try
 
-            If UCase(Mid(SaveFileDialog1.FileName, intLen - 2)) = "BMP" Then PictureBox1.Image.Save(SaveFileDialog1.FileName, System.Drawing.Imaging.ImageFormat.Bmp)
-            If UCase(Mid(SaveFileDialog1.FileName, intLen - 2)) = "JPG" Then PictureBox1.Image.Save(SaveFileDialog1.FileName, System.Drawing.Imaging.ImageFormat.Jpeg)
-            If UCase(Mid(SaveFileDialog1.FileName, intLen - 2)) = "PNG" Then PictureBox1.Image.Save(SaveFileDialog1.FileName, System.Drawing.Imaging.ImageFormat.Png)
-            If UCase(Mid(SaveFileDialog1.FileName, intLen - 2)) = "GIF" Then PictureBox1.Image.Save(SaveFileDialog1.FileName, System.Drawing.Imaging.ImageFormat.Gif)
-            If Array.IndexOf({"BMP", "JPG", "PNG", "GIF"}, UCase(Mid(SaveFileDialog1.FileName, intLen - 2))) < 0 Then MsgBox("Nothing was saved: the name must end in .bmp, .jpg, .png or .gif.", MsgBoxStyle.Exclamation, "Save As")
+            Select Case UCase(Mid(SaveFileDialog1.FileName, intLen - 2))
+                Case "BMP" : PictureBox1.Image.Save(SaveFileDialog1.FileName, System.Drawing.Imaging.ImageFormat.Bmp)
+                Case "JPG" : PictureBox1.Image.Save(SaveFileDialog1.FileName, System.Drawing.Imaging.ImageFormat.Jpeg)
+                Case "PNG" : PictureBox1.Image.Save(SaveFileDialog1.FileName, System.Drawing.Imaging.ImageFormat.Png)
+                Case "GIF" : PictureBox1.Image.Save(SaveFileDialog1.FileName, System.Drawing.Imaging.ImageFormat.Gif)
+                Case Else : MsgBox("Nothing was saved: the name must end in .bmp, .jpg, .png or .gif.", MsgBoxStyle.Exclamation, "Save As")
+            End Select
 
         Catch exError As Exception
             MsgBox(exError.Message, MsgBoxStyle.Exclamation, "Save As")
