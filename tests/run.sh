@@ -6,8 +6,10 @@ cd "$(dirname "$0")"
 dotnet build -nologo -v q
 runner=$(dotnet nuget locals global-packages -l | sed 's/^global-packages: //')/nunit.consolerunner/3.16.3/tools/nunit3-console.exe
 export MONO_REGISTRY_PATH=$(mktemp -d)
-# Xvfb picks a free display and writes its number once it takes connections.
-Xvfb -displayfd 3 -screen 0 1400x1000x24 -nolisten tcp 3>"$MONO_REGISTRY_PATH/display" 2>/dev/null &
+# Xvfb picks a free display and writes its number once it takes connections. -noreset: Mono opens
+# and closes a first connection, and its second one fails while Xvfb resets after the first.
+Xvfb -displayfd 3 -noreset -screen 0 1400x1000x24 -nolisten tcp 3>"$MONO_REGISTRY_PATH/display" 2>/dev/null &
 trap "kill $!" EXIT
 while [ ! -s "$MONO_REGISTRY_PATH/display" ]; do sleep 0.1; done
-DISPLAY=:$(cat "$MONO_REGISTRY_PATH/display") HOME=$MONO_REGISTRY_PATH mono "$runner" bin/Debug/net48/PCXFormat.Tests.dll --noresult
+# In process: NUnit's separate agent now and then died under Mono before it reported back.
+DISPLAY=:$(cat "$MONO_REGISTRY_PATH/display") HOME=$MONO_REGISTRY_PATH mono "$runner" bin/Debug/net48/PCXFormat.Tests.dll --noresult --inprocess
